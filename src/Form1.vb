@@ -108,6 +108,7 @@ Public Class Form1
                 End If
                 End
             End If
+            registrationForm.ShowDialog()
         End If
         If pref Then
             frmPref.ShowDialog(Me)

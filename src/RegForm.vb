@@ -133,8 +133,8 @@ Public Class RegForm
                             If Not WARegistry.IsRegistered("CD-Ejector") Then
                                 Dim expPeriod As Integer = WARegistry.ExpiryPeriod("WA", "CD-Ejector")
                                 Dim daysUsed As Integer = WARegistry.getNoOfDaysUsed("WA", "CD-Ejector")
-                                ' Expired when no period is left, or when fewer days remain than
-                                ' the stored days used.
+                                ' Expired when no period is left, or when the current day is below
+                                ' the stored days used (the clock was set back).
                                 If expPeriod <= 0 Or expPeriod < daysUsed Then
                                     displayExpiryMsg()
                                     Return False
@@ -210,6 +210,8 @@ Public Class RegForm
 
                     Dim hk As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\CD-Ejector", True)
                     hk.SetValue("InstallPath", WARegistry.Encrypt(System.Windows.Forms.Application.StartupPath & "\CD-Ejector.exe"))
+                    hk.SetValue("enable", "1")
+                    hk.SetValue("status", "0")
                     WARegistry.CreateExpirySetting("CD-Ejector", Now.Date, 30)
                     WARegistry.CreatePermanentKey("WA", "CD-Ejector", WARegistry.XML_File)
                     hk = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\\WA\\CD-Ejector", True)
