@@ -4,14 +4,15 @@ Imports System.Reflection
 ''' The child process of the tests: "dump" prints the program's registry keys (decrypted where
 ''' WARegistry encrypted them); otherwise it starts CD-Ejector in this process with the arguments
 ''' after "--" and plays the steps before them, one a second, as a user would:
-''' trial:N (before the start: a first start whose trial began N days back), Form.control (click), Form.Close(),
-''' Form.control=value (type, tick or choose), Form.control? (print it), Form.control~hover or ~leave
-''' (print its image's corner), msgbox (print and close it), endsession (Windows' part at session
-''' end), forms (print the open forms), wait:N (N seconds). Exit code 3: still running after them.
+''' trial:N (before the start: a first start whose trial began N days back), Form.control (click),
+''' Form.Close(), Form.control=value (type, tick or choose), Form.control? (print it),
+''' Form.control~hover or ~leave (print its image's corner), msgbox (print and close it), endsession
+''' (Windows' part at session end), forms (print the open forms), wait:N (N seconds). Exit code 3:
+''' still running after them; 4: a step's window did not open within 20 s.
 ''' </summary>
 Module Driver
     Private ReadOnly steps As New Queue(Of String)
-    Private idleUntil As Date
+    Private idleUntil As Date, waitingSince As Date = Now
 
     Function Main(ByVal args() As String) As Integer
         If args(0) = "dump" Then
@@ -52,7 +53,10 @@ Module Driver
     End Function
 
     Private Sub tick(ByVal sender As Object, ByVal e As EventArgs)
-        If Now < idleUntil Then Return
+        If Now < idleUntil Then
+            waitingSince = Now
+            Return
+        End If
         If steps.Count = 0 Then
             Console.WriteLine("running")
             Environment.Exit(3)
@@ -60,7 +64,13 @@ Module Driver
         Dim stepText As String = steps.Peek()
         Dim parts() As String = stepText.Split(New Char() {"."c}, 2)
         Dim form As Form = openForm(If(stepText = "msgbox", "MessageBoxForm", If(stepText = "endsession", "Form1", parts(0))))
-        If form Is Nothing AndAlso Not stepText.StartsWith("wait:") AndAlso stepText <> "forms" Then Return
+        If form Is Nothing AndAlso Not stepText.StartsWith("wait:") AndAlso stepText <> "forms" Then
+            If Now > waitingSince.AddSeconds(20) Then
+                Console.WriteLine("stuck at " & stepText)
+                Environment.Exit(4)
+            End If
+            Return
+        End If
         steps.Dequeue()
         idleUntil = Now.AddSeconds(1)
         If stepText.StartsWith("wait:") Then
