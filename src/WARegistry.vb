@@ -79,9 +79,10 @@ Public Module WARegistry
     End Function
 
     Public Sub CreatePermanentSetting(ByVal parent As String, ByVal name As String, ByVal start As Date, ByVal days As Integer)
-        CreateExpirySetting(pair(parent, name), start, days)
+        Dim key As String = pair(parent, name)
+        CreateExpirySetting(key, start, days)
         For Each v As String In fileVal
-            addNewNode(v, getKeyValue(pair(parent, name), v))
+            addNewNode(v, getKeyValue(key, v))
         Next
     End Sub
 
@@ -116,10 +117,11 @@ Public Module WARegistry
     ''' it is over, when the clock is before its start, or when the key is marked expired.
     ''' </summary>
     Public Function ExpiryPeriod(ByVal parent As String, ByVal name As String) As Integer
-        Dim start As String = Decrypt(getKeyValue(pair(parent, name), "t1"))
-        If start Is Nothing OrElse Decrypt(getKeyValue(pair(parent, name), "t4")) = "expired" Then Return 0
+        Dim key As String = pair(parent, name)
+        Dim start As String = Decrypt(getKeyValue(key, "t1"))
+        If start Is Nothing OrElse Decrypt(getKeyValue(key, "t4")) = "expired" Then Return 0
         Dim elapsed As Integer = Now.Date.Subtract(CDate(start)).Days
-        Dim days As Integer = CInt(Decrypt(getKeyValue(pair(parent, name), "t2")))
+        Dim days As Integer = CInt(Decrypt(getKeyValue(key, "t2")))
         If elapsed < days Then Return elapsed + 1
         Return days - elapsed
     End Function

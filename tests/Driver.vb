@@ -31,11 +31,7 @@ Module Driver
         If split < 0 Then split = args.Length
         For Each stepText As String In args.Take(split)
             If stepText.StartsWith("trial:") Then
-                Dim startDay As Date = Now.Date.AddDays(-CInt(stepText.Substring(6)))
-                Dim regForm As New RegForm
-                regForm.registered()
-                WARegistry.CreateExpirySetting("CD-Ejector", startDay, 30)
-                WARegistry.CreatePermanentSetting("WA", "CD-Ejector", startDay, 30)
+                startedDaysBack(CInt(stepText.Substring(6)))
             Else
                 steps.Enqueue(stepText)
             End If
@@ -47,6 +43,14 @@ Module Driver
         Console.WriteLine("returned")
         Return 0
     End Function
+
+    ''' <summary>A first start, then the trial's start moved the given days back.</summary>
+    Sub startedDaysBack(ByVal days As Integer)
+        Dim regForm As New RegForm
+        regForm.registered()
+        WARegistry.CreateExpirySetting("CD-Ejector", Now.Date.AddDays(-days), 30)
+        WARegistry.CreatePermanentSetting("WA", "CD-Ejector", Now.Date.AddDays(-days), 30)
+    End Sub
 
     Private Function openForm(ByVal typeName As String) As Form
         Return Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = typeName AndAlso f.Visible)

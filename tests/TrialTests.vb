@@ -22,13 +22,6 @@ Public Class TrialTests
         Return regForm
     End Function
 
-    ''' <summary>A first start, then the trial's start moved the given days back.</summary>
-    Private Sub startedDaysBack(ByVal days As Integer)
-        startProgram()
-        WARegistry.CreateExpirySetting(Product, Now.Date.AddDays(-days), 30)
-        WARegistry.CreatePermanentSetting("WA", Product, Now.Date.AddDays(-days), 30)
-    End Sub
-
     Private Function message(ByVal regForm As RegForm) As String
         Return regForm.Controls.Find("lblMessage", True)(0).Text
     End Function
