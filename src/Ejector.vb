@@ -6,20 +6,20 @@ Public Class Ejector
    ''' </summary>
    Public ejectedDrive As List(Of String) = New List(Of String)()
 
-   Private Declare Ansi Function mciSendString Lib "winmm.dll" Alias "mciSendStringA" (ByVal lpstrCommand As String, ByVal lpstrReturnString As String, ByVal uReturnLength As Long, _
-   ByVal hwndCallback As Long) As Long
+   Private Declare Ansi Function mciSendString Lib "winmm.dll" Alias "mciSendStringA" (ByVal lpstrCommand As String, ByVal lpstrReturnString As String, ByVal uReturnLength As Integer, _
+   ByVal hwndCallback As Integer) As Integer
 
    Private Sub Shutdown_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnShutdown.Click
+      closeAll()
       ' "-t 00" asks for no delay; End then stops the program at once, without the normal form
       ' closing events.
       Shell("shutdown -s -t 00")
-      closeAll()
       End
    End Sub
 
    Private Sub Restart_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRestart.Click
-      Shell("shutdown -r -t 00")
       closeAll()
+      Shell("shutdown -r -t 00")
       End
    End Sub
 
@@ -35,15 +35,15 @@ Public Class Ejector
    ''' the program.
    ''' </summary>
    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
-      Shell("shutdown -s -t 00")
       closeAll()
+      Shell("shutdown -s -t 00")
       Timer1.Stop()
       End
    End Sub
 
    Private Sub LogOff_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLogOff.Click
-      Shell("shutdown -l -t 00")
       closeAll()
+      Shell("shutdown -l")
       End
    End Sub
 

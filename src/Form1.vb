@@ -72,8 +72,8 @@ Public Class Form1
 
     Private Declare Function mciSendString Lib "winmm.dll" _
     Alias "mciSendStringA" (ByVal lpstrCommand As String, _
-    ByVal lpstrReturnString As String, ByVal uReturnLength As Long, _
-    ByVal hwndCallback As Long) As Long
+    ByVal lpstrReturnString As String, ByVal uReturnLength As Integer, _
+    ByVal hwndCallback As Integer) As Integer
 
 #End Region
     Dim i, x As Integer

@@ -4,7 +4,7 @@
 #include <stdio.h>
 #include <stdlib.h>
 
-long mciSendStringA(const char *command, char *returnString, long returnLength, long callback)
+unsigned int mciSendStringA(const char *command, char *returnString, unsigned int returnLength, void *callback)
 {
     const char *log = getenv("STUB_LOG");
     FILE *file;

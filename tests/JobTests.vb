@@ -127,14 +127,14 @@ Public Class JobTests
 
     <Theory>
     <InlineData("btnLogOff", "Logoff", "-l")>
-    <InlineData("btnShutdown", "Shutdown", "-s")>
-    <InlineData("btnRestart", "Restart", "-r")>
-    Public Sub EachEjectorButtonClosesTheTrayThenEndsTheSession(ByVal button As String, ByVal image As String, ByVal flag As String)
+    <InlineData("btnShutdown", "Shutdown", "-s -t 00")>
+    <InlineData("btnRestart", "Restart", "-r -t 00")>
+    Public Sub EachEjectorButtonClosesTheTrayThenEndsTheSession(ByVal button As String, ByVal image As String, ByVal arguments As String)
         Dim child As Child = New Child(Drives).Run("RegForm.btnEvaluate", "endsession", "Ejector." & button & "~Hover", "Ejector." & button & "~Leave", "Ejector." & button)
         Assert.Contains(button & "~Hover " & pixel(image & "_Over"), child.Output)
         Assert.Contains(button & "~Leave " & pixel(image & "_Up"), child.Output)
         Assert.Equal(0, child.ExitCode)
-        Assert.Equal({"set cdaudio!D door Open Wait", "set cdaudio!D door closed Wait", "shutdown " & flag & " -t 00"}, child.Log())
+        Assert.Equal({"set cdaudio!D door Open Wait", "set cdaudio!D door closed Wait", "shutdown " & arguments}, child.Log())
     End Sub
 
     <Fact>
