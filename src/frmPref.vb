@@ -25,6 +25,7 @@ Public Class frmPref
         Else
             chkAlwaysON.Checked = True
         End If
+        appKey.Close()
 
     End Sub
 
@@ -44,15 +45,17 @@ Public Class frmPref
         runner = machine.OpenSubKey("Software\\Microsoft\\Windows\\CurrentVersion\\Run", True)
         ' The entry name must match the one DelRegistry removes.
         runner.SetValue("WACD_Ejector", exePath)
+        runner.Close()
     End Sub
     Shared Sub DelRegistry()
         Dim machine As RegistryKey = Registry.LocalMachine
         Dim runKey As RegistryKey
         runKey = machine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True)
         ' Only deletes when the entry exists, because DeleteValue throws for a missing name.
-        If machine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True).GetValue("WACD_Ejector") IsNot Nothing Then
-            machine.OpenSubKey("Software\Microsoft\Windows\CurrentVersion\Run", True).DeleteValue("WACD_Ejector")
+        If runKey.GetValue("WACD_Ejector") IsNot Nothing Then
+            runKey.DeleteValue("WACD_Ejector")
         End If
+        runKey.Close()
     End Sub
 
     Public Sub killProcess()
@@ -125,6 +128,8 @@ Public Class frmPref
             killProcess()
             exitMe = True
         End If
+        appKey.Close()
+        waKey.Close()
 
 
         ' End stops the whole application, not just this window.
