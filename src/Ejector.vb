@@ -26,7 +26,7 @@ Public Class Ejector
    Private Sub StandBy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
    End Sub
 
-   Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+   Private Sub Ejector_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
       Timer1.Start()
    End Sub
 

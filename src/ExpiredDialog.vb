@@ -14,7 +14,7 @@ Public NotInheritable Class ExpiredDialog
          ByVal lpDirectory As String, _
          ByVal lpResult As String) As Integer
 
-    Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
+    Private Sub OKButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OKButton.Click
         ' The designer gives this button DialogResult Cancel, so it is set to OK here and the
         ' caller sees OK after Close.
         DialogResult = Windows.Forms.DialogResult.OK

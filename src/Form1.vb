@@ -36,7 +36,7 @@ Public Class Form1
                 '//Parse the argument for flags and values.
                 If arg.Split("="c)(0).ToLower() = "/u" Then
                     Dim productCode As String = arg.Split("="c)(1)
-                    Dim msiexec As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.System)
+                    Dim systemFolder As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.System)
                     '//kill any open instances of the application.
                     Try
                         Dim processes() As System.Diagnostics.Process = System.Diagnostics.Process.GetProcessesByName("CD-Ejector")
@@ -51,7 +51,7 @@ Public Class Form1
                     End Try
 
                     '//Setup the uninstall process.
-                    Dim uninstall As New System.Diagnostics.ProcessStartInfo(msiexec & "\msiexec.exe", "/x """ & productCode.Replace("""", "") & """")
+                    Dim uninstall As New System.Diagnostics.ProcessStartInfo(systemFolder & "\msiexec.exe", "/x """ & productCode.Replace("""", "") & """")
                     '//Launch the uninstall process.
                     System.Diagnostics.Process.Start(uninstall)
                     '//Exit the main window.

@@ -10,7 +10,7 @@ Public Class frmPref
         killProcess()
     End Sub
 
-    Private Sub Form2_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub frmPref_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim appKey As RegistryKey
         appKey = Registry.LocalMachine.OpenSubKey("Software\\CD-Ejector", True)
         ' A status of "0" selects "On" (index 0); any other stored value selects "Off".
