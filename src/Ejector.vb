@@ -73,11 +73,10 @@ Public Class Ejector
 
    Private Sub closeAll()
       ' With an empty list no command is sent.
-      Dim allDrive As String() = ejectedDrive.ToArray()
-      For Each value As String In allDrive
+      For Each value As String In ejectedDrive
          ' Each entry follows "cdaudio!" as the drive, so "E:" gives "set cdaudio!E: door closed
          ' Wait"; Wait holds each call until that tray has closed.
-         mciSendString(("set cdaudio!" & value & " door closed Wait"), CStr(0L), 0, 0)
+         mciSendString("set cdaudio!" & value & " door closed Wait", CStr(0L), 0, 0)
       Next
    End Sub
 

@@ -58,7 +58,7 @@ Public NotInheritable Class ExpiredDialog
             File.Delete(tempFilename)
         Catch ex As Exception
             'just display the buy now message
-            MsgBox("To purchase " & ProductName & " go to the following URL: " & vbCrLf & vbCrLf & "http://store.kagi.com/cgi-bin/store.cgi?storeID=YOUR_STORE_ID", MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Purchase " & ProductName)
+            MsgBox("To purchase " & ProductName & " go to the following URL: " & vbCrLf & vbCrLf & purchaseURL, MsgBoxStyle.Information Or MsgBoxStyle.OkOnly, "Purchase " & ProductName)
         End Try
     End Sub
 
@@ -71,8 +71,7 @@ Public NotInheritable Class ExpiredDialog
         ' Add any initialization after the InitializeComponent() call.
         SetTopLevel(True)
 
-        Dim tit As String = My.Application.Info.Title
-        If Not tit = "" Then
+        If Not My.Application.Info.Title = "" Then
             ApplicationTitle = My.Application.Info.Title
         Else
             ApplicationTitle = Path.GetFileNameWithoutExtension(My.Application.Info.AssemblyName)

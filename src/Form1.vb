@@ -143,7 +143,7 @@ Public Class Form1
                         ' requested.
                         Dim command As String = "set cdaudio!" & fsoDrive.DriveLetter & " door Open Wait"
                         Dim ret As String = CStr(0&)
-                        mciSendString(command, ret, 0&, 0&)
+                        mciSendString(command, ret, 0, 0)
 
                         transWindow.ejectedDrive.Add(fsoDrive.DriveLetter)
                     Catch ex As Exception

@@ -41,8 +41,7 @@ Public Class frmPref
         ' list.
         Dim exePath As String = WARegistry.Decrypt(CStr(hklm.OpenSubKey("Software\\CD-Ejector").GetValue("InstallPath")))
         Dim runner As RegistryKey
-        Dim machine As RegistryKey = Registry.LocalMachine
-        runner = machine.OpenSubKey("Software\\Microsoft\\Windows\\CurrentVersion\\Run", True)
+        runner = hklm.OpenSubKey("Software\\Microsoft\\Windows\\CurrentVersion\\Run", True)
         ' The entry name must match the one DelRegistry removes.
         runner.SetValue("WACD_Ejector", exePath)
         runner.Close()
@@ -78,13 +77,12 @@ Public Class frmPref
             machine = Registry.LocalMachine
             Dim appKey As RegistryKey = machine.OpenSubKey("Software\\CD-Ejector")
             Dim path As String = WARegistry.Decrypt(CStr(appKey.GetValue("InstallPath")))
-            Dim sP As String = path
 
             Dim pArray() As Process = Process.GetProcessesByName("CD-Ejector")
 
             If pArray.Length = 0 Then
                 'exec and exit
-                System.Diagnostics.Process.Start(sP, "showRegForm=" & showRegForm)
+                System.Diagnostics.Process.Start(path, "showRegForm=" & showRegForm)
                 exitMe = True
             Else
                 exitMe = False
